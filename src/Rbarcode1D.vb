@@ -288,7 +288,7 @@ Public Class Rbarcode1D
         encCodabar = Split("0ünnnnnwwü1ünnnnwwnü2ünnnwnnwü3üwwnnnnnü4ünnwnnwnü5üwnnnnwnü6ünwnnnnwü7ünwnnwnnü8ünwwnnnnü9üwnnwnnnü-ünnnwwnnü$ünnwwnnnü:üwnnnwnwü/üwnwnnnwü.üwnwnwnnü+ünnwnwnwüAünnwwnwnüBünwnwnnwüCünnnwnwwüDünnnwwwn", "ü")
         countCodabar = 20
 
-        enc93 = Split("0ü131112ü1ü111213ü2ü111312ü3ü111411ü4ü121113ü5ü121212ü6ü121311ü7ü111114ü8ü131211ü9ü141111üAü211113üBü211212üCü211311üDü221112üEü221211üFü231111üGü112113üHü112212üIü112311üJü122112üKü132111üLü111123üMü111222üNü111321üOü121122üPü131121üQü212112üRü212211üSü211122üTü211221üUü221121üVü222111üWü112122üXü112221üYü112121üZü123111ü-ü121131ü.ü311112ü ü311211ü$ü321111ü/ü112131ü+ü113121ü%ü211131ü_1ü121211ü_2ü312111ü_3ü311121ü_4ü122211", "ü")
+        enc93 = Split("0ü131112ü1ü111213ü2ü111312ü3ü111411ü4ü121113ü5ü121212ü6ü121311ü7ü111114ü8ü131211ü9ü141111üAü211113üBü211212üCü211311üDü221112üEü221211üFü231111üGü112113üHü112212üIü112311üJü122112üKü132111üLü111123üMü111222üNü111321üOü121122üPü131121üQü212112üRü212211üSü211122üTü211221üUü221121üVü222111üWü112122üXü112221üYü122121üZü123111ü-ü121131ü.ü311112ü ü311211ü$ü321111ü/ü112131ü+ü113121ü%ü211131ü_1ü121221ü_2ü312111ü_3ü311121ü_4ü122211", "ü")
         count93 = 47
 
         upcLeft = Split("0ü3211ü1ü2221ü2ü2122ü3ü1411ü4ü1132ü5ü1231ü6ü1114ü7ü1312ü8ü1213ü9ü3112", "ü")
@@ -333,15 +333,15 @@ Public Class Rbarcode1D
         code128Bars = Split("212222ü222122ü222221ü121223ü121322ü131222ü122213ü122312ü132212ü221213ü221312ü231212ü112232ü122132ü122231ü113222ü123122ü123221ü223211ü221132ü221231ü213212ü223112ü312131ü311222ü321122ü321221ü312212ü322112ü322211ü212123ü212321ü232121ü111323ü131123ü131321ü112313ü132113ü132311ü211313ü231113ü231311ü112133ü112331ü132131ü113123ü113321ü133121ü313121ü211331ü231131ü213113ü213311ü213131ü311123ü311321ü331121ü312113ü312311ü332111ü314111ü221411ü431111ü111224ü111422ü121124ü121421ü141122ü141221ü112214ü112412ü122114ü122411ü142112ü142211ü241211ü221114ü413111ü241112ü134111ü111242ü121142ü121241ü114212ü124112ü124211ü411212ü421112ü421211ü212141ü214121ü412121ü111143ü111341ü131141ü114113ü114311ü411113ü411311ü113141ü114131ü311141ü411131", "ü")
         count128Bars = 103
 
-        Code128A = Split(" ü!ü\""ü#ü$ü%ü&ü'ü(ü)ü*ü+ü,ü-ü.ü/ü0ü1ü2ü3ü4ü5ü6ü7ü8ü9ü:ü;ü<ü=ü>ü?ü@üAüBüCüDüEüFüGüHüIüJüKüLüMüNüOüPüQüRüSüTüUüVüWüXüYüZü[ü\\ü]ü^ü_ü" & _
-                         Chr(0) & Chr(1) & Chr(2) & Chr(3) & Chr(4) & Chr(5) & Chr(6) & Chr(7) & _
-                         Chr(8) & Chr(9) & Chr(10) & Chr(11) & Chr(12) & Chr(13) & Chr(14) & Chr(15) & _
-                         Chr(16) & Chr(17) & Chr(18) & Chr(19) & Chr(20) & Chr(21) & Chr(22) & Chr(23) & _
-                         Chr(24) & Chr(25) & Chr(26) & Chr(27) & Chr(28) & Chr(29) & Chr(30) & Chr(31) & _
+        Code128A = Split(" ü!ü""ü#ü$ü%ü&ü'ü(ü)ü*ü+ü,ü-ü.ü/ü0ü1ü2ü3ü4ü5ü6ü7ü8ü9ü:ü;ü<ü=ü>ü?ü@üAüBüCüDüEüFüGüHüIüJüKüLüMüNüOüPüQüRüSüTüUüVüWüXüYüZü[ü\ü]ü^ü_ü" & _
+                         Chr(0) & "ü" & Chr(1) & "ü" & Chr(2) & "ü" & Chr(3) & "ü" & Chr(4) & "ü" & Chr(5) & "ü" & Chr(6) & "ü" & Chr(7) & "ü" & _
+                         Chr(8) & "ü" & Chr(9) & "ü" & Chr(10) & "ü" & Chr(11) & "ü" & Chr(12) & "ü" & Chr(13) & "ü" & Chr(14) & "ü" & Chr(15) & "ü" & _
+                         Chr(16) & "ü" & Chr(17) & "ü" & Chr(18) & "ü" & Chr(19) & "ü" & Chr(20) & "ü" & Chr(21) & "ü" & Chr(22) & "ü" & Chr(23) & "ü" & _
+                         Chr(24) & "ü" & Chr(25) & "ü" & Chr(26) & "ü" & Chr(27) & "ü" & Chr(28) & "ü" & Chr(29) & "ü" & Chr(30) & "ü" & Chr(31) & "ü" & _
                          "_96ü_97ü_98ü_99ü_100ü_101ü_102", "ü")
-        count128A = 71
+        count128A = 103
 
-        Code128B = Split(" ü!ü\""ü#ü$ü%ü&ü'ü(ü)ü*ü+ü,ü-ü.ü/ü0ü1ü2ü3ü4ü5ü6ü7ü8ü9ü:ü;ü<ü=ü>ü?ü@üAüBüCüDüEüFüGüHüIüJüKüLüMüNüOüPüQüRüSüTüUüVüWüXüYüZü[ü\\ü]ü^ü_ü`üaübücüdüeüfügühüiüjükülümünüoüpüqürüsütüuüvüwüxüyüzü{ü_92ü}ü~ü_95ü_96ü_97ü_98ü_99ü_100ü_101ü_102", "ü")
+        Code128B = Split(" ü!ü""ü#ü$ü%ü&ü'ü(ü)ü*ü+ü,ü-ü.ü/ü0ü1ü2ü3ü4ü5ü6ü7ü8ü9ü:ü;ü<ü=ü>ü?ü@üAüBüCüDüEüFüGüHüIüJüKüLüMüNüOüPüQüRüSüTüUüVüWüXüYüZü[ü\ü]ü^ü_ü`üaübücüdüeüfügühüiüjükülümünüoüpüqürüsütüuüvüwüxüyüzü{ü|ü}ü~ü_95ü_96ü_97ü_98ü_99ü_100ü_101ü_102", "ü")
         count128B = 103
 
         Code128C = Split("00ü01ü02ü03ü04ü05ü06ü07ü08ü09ü10ü11ü12ü13ü14ü15ü16ü17ü18ü19ü20ü21ü22ü23ü24ü25ü26ü27ü28ü29ü30ü31ü32ü33ü34ü35ü36ü37ü38ü39ü40ü41ü42ü43ü44ü45ü46ü47ü48ü49ü50ü51ü52ü53ü54ü55ü56ü57ü58ü59ü60ü61ü62ü63ü64ü65ü66ü67ü68ü69ü70ü71ü72ü73ü74ü75ü76ü77ü78ü79ü80ü81ü82ü83ü84ü85ü86ü87ü88ü89ü90ü91ü92ü93ü94ü95ü96ü97ü98ü99ü_100ü_101ü_102", "ü")
@@ -460,8 +460,6 @@ oops:
     ''' element advances narrowBar + wideBar, the bar plus its gap.
     ''' </summary>
     Private Sub paintPostNetBars(ByVal g As Graphics, ByVal e As String, ByVal height As Integer)
-        Dim myPen As Pen
-        Dim startPt, endpt As Object
         Dim i As Integer
         Dim c As String
         Dim shortBar As Integer = shortBarHeight
@@ -469,16 +467,10 @@ oops:
         For i = 1 To Len(e)
             c = subStr(e, i - 1, 1)
             If c = "0" Then
-                myPen = New Pen(mbarColor, 1)
-                startPt = New PointF(xpos, height + (tallBar - shortBar))
-                endpt = New PointF(xpos + narrowBar - 1, height + tallBar - 1)
-                g.DrawLine(myPen, startPt, endpt)
+                g.FillRectangle(New SolidBrush(mbarColor), xpos, height + (tallBar - shortBar), narrowBar, shortBar)
             End If
             If c = "1" Then
-                myPen = New Pen(mbarColor, 1)
-                startPt = New PointF(xpos, height)
-                endpt = New PointF(xpos + narrowBar - 1, height + tallBar - 1)
-                g.DrawLine(myPen, startPt, endpt)
+                g.FillRectangle(New SolidBrush(mbarColor), xpos, height, narrowBar, tallBar)
             End If
 
             xpos += narrowBar
@@ -948,7 +940,7 @@ oops:
             c = translateFNC(c)
 
             ' FNC1 after the start character
-            If i = 0 Then
+            If weight = 1 Then
                 j = findIndex(Code128C, count128C, "_102")
                 paintBars(g, "bwbwbw", code128Bars(j))
                 ' This value takes weight 1, so the first data character gets weight 2.
@@ -994,21 +986,28 @@ oops:
                     weight += 1
                     paintBars(g, "bwbwbw", code128Bars(j))
                     c = CStr(Val(c) + 16)
-                    j = findIndex(Code128B, count128B, c)
+                    j = findIndex(Code128C, count128C, c)
                     If j >= 0 Then
                         paintBars(g, "bwbwbw", code128Bars(j))
                         sum = sum + j * weight
                     End If
                     done = True
                 End If
-                ' Any other character leaves set C: the set is chosen again and i is stepped back,
-                ' so the same character is handled in that set on the next pass.
+                ' Any other character leaves set C: the set is chosen again, its Code A or Code B
+                ' character is drawn and i is stepped back, so the same character is handled in
+                ' that set on the next pass.
                 If Not done And Not isDigitChar(pair) Then
                     currentSet = selectCode128Set(wText, i)
+                    j = findIndex(Code128C, count128C, IIf(currentSet = tCode128Type.code128A, "_101", "_100"))
+                    paintBars(g, "bwbwbw", code128Bars(j))
+                    sum = sum + j * weight
                     i = i - 1
                 End If
             ElseIf selectCode128Set(wText, i) = tCode128Type.code128C Then
                 currentSet = tCode128Type.code128C
+                j = findIndex(Code128B, count128B, "_99")
+                paintBars(g, "bwbwbw", code128Bars(j))
+                sum = sum + j * weight
                 i = i - 1
             Else
                 tableCount = count128A
@@ -1032,6 +1031,7 @@ oops:
                     End If
                     paintBars(g, "bwbwbw", code128Bars(shiftCode))
                     sum = sum + shiftCode * weight
+                    weight += 1
                     table = Code128B
                     tableCount = count128B
                 End If
@@ -1049,6 +1049,7 @@ oops:
                     End If
                     paintBars(g, "bwbwbw", code128Bars(shiftCode))
                     sum = sum + shiftCode * weight
+                    weight += 1
                     table = Code128A
                     tableCount = count128A
                 End If
@@ -1405,11 +1406,11 @@ oops:
         Next i
 
         If checksumAdd Then
-            paintBars(g, "bwbwbw", enc11(checkC * 2 + 1))
+            paintBars(g, "bwbwbw", enc11(checkC * 2 + 1) & "n")
             sText = wText & enc11(checkC * 2)
             ' K is drawn only for more than 10 characters. A check value of 10 is drawn as "-".
             If Len(wText) > 10 Then
-                paintBars(g, "bwbwbw", enc11(checkK * 2 + 1))
+                paintBars(g, "bwbwbw", enc11(checkK * 2 + 1) & "n")
                 sText &= enc11(checkK * 2)
             End If
         End If
@@ -1651,9 +1652,9 @@ oops:
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
                     j = findPair(enc93, count93, c)
-                    ' The shift key sits left of its base character, so it takes the next higher
-                    ' weight, and the weight advances twice for such a character.
-                    sum = sum + j * (weight + 1)
+                    ' The shift key sits left of its base character, so it takes the next
+                    ' weight of the cycle, and the weight advances twice for such a character.
+                    sum = sum + j * (weight Mod 20 + 1)
                     c = subStr(ext, 2, 1)
                     j = findPair(enc93, count93, c)
                     sum = sum + j * weight
@@ -1687,7 +1688,7 @@ oops:
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
                     j = findPair(enc93, count93, c)
-                    sum = sum + j * (weight + 1)
+                    sum = sum + j * (weight Mod 15 + 1)
                     c = subStr(ext, 2, 1)
                     j = findPair(enc93, count93, c)
                     sum = sum + j * weight
