@@ -65,13 +65,6 @@ Public Class SymbologyTests
     End Sub
 
     <Fact>
-    Public Sub UpcAAppendsItsCheckDigitToCode()
-        Dim barcode As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.UPCA, .Code = "03600029145"}
-        Assert.Equal("101" & Ean("036000", "LLLLLL") & "01010" & Ean("291452", "RRRRRR") & "101", PaintRow(barcode, 12))
-        Assert.Equal("036000291452", barcode.Code)
-    End Sub
-
-    <Fact>
     Public Sub Industrial25CarriesItsDigitsInTheBars()
         Dim barcode As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.IND25, .Code = "1234"}
         Dim row As String = PaintRow(barcode, 12)
@@ -101,18 +94,15 @@ Public Class SymbologyTests
         Assert.Equal({47}.Concat(values).Concat({48}).ToArray(), SymbolValues(PaintRow(barcode, 12), code93Patterns))
     End Sub
 
-    <Fact>
-    Public Sub Ean13TakesTheParityOfItsFirstDigit()
-        Dim barcode As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.EAN13, .Code = "400638133393"}
-        Assert.Equal("101" & Ean("006381", "LGLLGG") & "01010" & Ean("333931", "RRRRRR") & "101", PaintRow(barcode, 12))
-        Assert.Equal("4006381333931", barcode.Code)
-    End Sub
-
-    <Fact>
-    Public Sub Ean8AppendsItsCheckDigitToCode()
-        Dim barcode As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.EAN8, .Code = "9638507"}
-        Assert.Equal("101" & Ean("9638", "LLLL") & "01010" & Ean("5074", "RRRR") & "101", PaintRow(barcode, 12))
-        Assert.Equal("96385074", barcode.Code)
+    <Theory>
+    <InlineData(Rbarcode1D.tbarType.UPCA, "03600029145", "036000291452", "036000", "LLLLLL", "291452")>
+    <InlineData(Rbarcode1D.tbarType.EAN13, "400638133393", "4006381333931", "006381", "LGLLGG", "333931")>
+    <InlineData(Rbarcode1D.tbarType.EAN8, "9638507", "96385074", "9638", "LLLL", "5074")>
+    Public Sub UpcAAndEanAppendTheirCheckDigitToCode(ByVal barType As Rbarcode1D.tbarType, ByVal code As String, ByVal checkedCode As String, ByVal left As String, ByVal leftSets As String, ByVal right As String)
+        ' EAN-13 draws its first digit in the sets of the left half, here 4's LGLLGG
+        Dim barcode As New Rbarcode1D() With {.BarType = barType, .Code = code}
+        Assert.Equal("101" & Ean(left, leftSets) & "01010" & Ean(right, New String("R"c, right.Length)) & "101", PaintRow(barcode, 12))
+        Assert.Equal(checkedCode, barcode.Code)
     End Sub
 
     <Fact>
