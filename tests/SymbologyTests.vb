@@ -125,7 +125,7 @@ Public Class SymbologyTests
 
     <Fact>
     Public Sub PostnetDrawsUprightTallAndShortBars()
-        ' BarHeight puts the trial mark below the POSTNET bars, which are 20 pixels from the top margin
+        ' BarHeight puts the trial mark below the POSTNET bars, the 20 pixels under the top margin
         Dim barcode As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.POSTNET, .Code = "12345", .Xsize = 2, .BarHeight = 40}
         ' Frame bar, 1 to 5, the check digit 5 and the frame bar: a bar of one module, then two of space
         Dim bars As String = "1" & "00011" & "00101" & "00110" & "01001" & "01010" & "01010" & "1"
