@@ -411,6 +411,7 @@ Public Class Rbarcode1D
                 ' bars downward.
                 endpt = New PointF(xpos + i, height + barHeightPixels - 1 + cHeightAdd)
                 g.DrawLine(myPen, startPt, endpt)
+                myPen.Dispose()
             Next
         End If
 
@@ -450,6 +451,8 @@ OOPSend:
         Exit Function
 oops:
         saveToFile = Err.Number
+        grafico.Dispose()
+        bmp.Dispose()
 
         Resume OOPSend
 
@@ -672,9 +675,9 @@ oops:
         ' Supplement digits come from BarSupplement when it is not empty; the text passed here is
         ' used only otherwise.
         If showSup2 Then
-            paintSup2(g, CStr(subStr(wText, 1, 3)))
+            paintSup2(g, CStr(subStr(wText, 1, 2)))
         ElseIf showSup5 Then
-            paintSup5(g, CStr(subStr(wText, 1, 6)))
+            paintSup5(g, CStr(subStr(wText, 1, 5)))
         End If
     End Sub
 
@@ -1528,9 +1531,9 @@ oops:
         For i = 0 To Len(wText) - 1
             code = Asc(subStr(wText, i, 1))
             ' Character codes index ext39, whose entries are one or two base Code 39 characters.
-            ' Each base character is drawn and counted in the check sum separately. Codes above
-            ' 128 are skipped.
-            If code <= 128 Then
+            ' Each base character is drawn and counted in the check sum separately. Codes from
+            ' 128 up are skipped.
+            If code < 128 Then
                 ext = ext39(code)
                 For k = 0 To Len(ext) - 1
                     c = subStr(ext, k, 1)
@@ -1625,7 +1628,7 @@ oops:
         Dim weight As Integer
         For i = 0 To Len(wText) - 1
             code = Asc(subStr(wText, i, 1))
-            If code <= 128 Then
+            If code < 128 Then
                 ext = ext93(code)
                 ' Three-character entries are a two-character shift key followed by a base
                 ' character, and both are drawn.
@@ -1647,7 +1650,7 @@ oops:
         sum = 0
         For i = Len(wText) - 1 To 0 Step -1
             code = Asc(subStr(wText, i, 1))
-            If code <= 128 Then
+            If code < 128 Then
                 ext = ext93(code)
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
@@ -1683,7 +1686,7 @@ oops:
         sum = checkC
         For i = Len(wText) - 1 To 0 Step -1
             code = Asc(subStr(wText, i, 1))
-            If code <= 128 Then
+            If code < 128 Then
                 ext = ext93(code)
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
@@ -1822,9 +1825,9 @@ oops:
                 n = n + 1
             End If
             If CodeSet = tCode128Type.code128C Then
-                codeLength = (11 * n + 35) * moduleWidth
-            Else
                 codeLength = CInt((5.5 * n + 35) * moduleWidth)
+            Else
+                codeLength = (11 * n + 35) * moduleWidth
             End If
         End If
         If BarType = tbarType.EAN128 Then
@@ -1898,7 +1901,7 @@ oops:
             End If
             For i = 0 To Len(wText) - 1
                 j = Asc(subStr(wText, i, 1))
-                If j <= 128 Then
+                If j < 128 Then
                     temp = ext39(j)
                     n = n + Len(temp)
                 End If
@@ -1916,7 +1919,7 @@ oops:
             last = Len(wText) - 1
             For i = 0 To last
                 j = Asc(subStr(wText, i, 1))
-                If j <= 128 Then
+                If j < 128 Then
                     ' CODE93 and CODE93EXT count characters through the ext39 table; two-character
                     ' entries count as two symbols.
                     temp = ext39(j)
@@ -1951,6 +1954,7 @@ oops:
         g.Clear(mbackColor)
 
         sText = ""
+        suppText = ""
         'Calculate length and widths
         paintCodesLens()
 
@@ -2075,7 +2079,7 @@ oops:
                 ypos = CInt(BarHeight + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
-            If BarType = tbarType.EAN13 And guardBars And Len(sText) * charWidthVal >= 13 Then
+            If BarType = tbarType.EAN13 And guardBars And Len(sText) >= 13 Then
                 ' EAN-13 prints the first digit left of the start guard. The other twelve are
                 ' centred in two groups of six between the recorded guard positions.
                 g.DrawString(CStr(subStr(sText, 0, 1)), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))

@@ -22,6 +22,11 @@ Public Class SymbologyTests
         Dim plus As String = "nwnnnwnwn"
         ' *, C+O+D+E39+X, the check character E and *
         Assert.Equal(Modules(Join({"nwnnwnwnn", "wnwnnwnnn", plus, "wnnnwnnwn", plus, "nnnnwwnnw", plus, "wnnnwwnnn", "wnwwnnnnn", "nnwwnnwnn", plus, "nwnnwnnnw", "wnnnwwnnn", "nwnnwnwnn"}, "n")), PaintRow(barcode, 12))
+        ' Both full ASCII forms skip a character from code 128 up
+        For Each barType As Rbarcode1D.tbarType In {Rbarcode1D.tbarType.BAR39EXT, Rbarcode1D.tbarType.CODE93EXT}
+            barcode.BarType = barType
+            Assert.Equal(PaintRow(barcode, 12), PaintRow(New Rbarcode1D() With {.BarType = barType, .Code = "Code39x" & Chr(128)}, 12))
+        Next
     End Sub
 
     <Fact>
@@ -159,5 +164,12 @@ Public Class SymbologyTests
         ' 52495 has the check digit 1 and so the parity GLGLL; 12 mod 4 = 0 gives LL
         Assert.Equal({mainRows(0), "1011" & Ean("5", "G") & "01" & Ean("2", "L") & "01" & Ean("4", "G") & "01" & Ean("9", "L") & "01" & Ean("5", "L")}, Regex.Split(PaintRow(ean13, 30), "0{7,}"))
         Assert.Equal({mainRows(1), "1011" & Ean("1", "L") & "01" & Ean("2", "L")}, Regex.Split(PaintRow(upce, 30), "0{7,}"))
+        ' A new BarSupplement prints its own digits, as on a control that never showed the old ones
+        ean13.BarSupplement = "12345"
+        Dim files As String() = {Path.GetTempFileName(), Path.GetTempFileName()}
+        ean13.saveToFile(files(0), "PNG")
+        Dim fresh As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.EAN13, .Code = "400638133393", .BarHeight = 60, .BarUPCEANSupplement5 = "True", .BarSupplement = "12345"}
+        fresh.saveToFile(files(1), "PNG")
+        Assert.Equal(File.ReadAllBytes(files(1)), File.ReadAllBytes(files(0)))
     End Sub
 End Class
