@@ -404,15 +404,15 @@ Public Class Rbarcode1D
         Dim i As Integer
 
         If paint Then
+            myPen = New Pen(mbarColor, 1)
             For i = 0 To w - 1
-                myPen = New Pen(mbarColor, 1)
                 startPt = New PointF(xpos + i, height)
                 ' cHeightAdd is non-zero only while paintGuardBars runs, which lengthens guard
                 ' bars downward.
                 endpt = New PointF(xpos + i, height + barHeightPixels - 1 + cHeightAdd)
                 g.DrawLine(myPen, startPt, endpt)
-                myPen.Dispose()
             Next
+            myPen.Dispose()
         End If
 
         xpos += w
@@ -467,18 +467,20 @@ oops:
         Dim c As String
         Dim shortBar As Integer = shortBarHeight
         Dim tallBar As Integer = tallBarHeight
+        Dim barBrush As New SolidBrush(mbarColor)
         For i = 1 To Len(e)
             c = subStr(e, i - 1, 1)
             If c = "0" Then
-                g.FillRectangle(New SolidBrush(mbarColor), xpos, height + (tallBar - shortBar), narrowBar, shortBar)
+                g.FillRectangle(barBrush, xpos, height + (tallBar - shortBar), narrowBar, shortBar)
             End If
             If c = "1" Then
-                g.FillRectangle(New SolidBrush(mbarColor), xpos, height, narrowBar, tallBar)
+                g.FillRectangle(barBrush, xpos, height, narrowBar, tallBar)
             End If
 
             xpos += narrowBar
             xpos += wideBar
         Next
+        barBrush.Dispose()
 
     End Sub
 
