@@ -32,6 +32,15 @@ Friend Module BarReader
     End Function
 
     ''' <summary>
+    ''' The bytes of the PNG file that saveToFile writes for the control.
+    ''' </summary>
+    Function SavedPng(ByVal barcode As Rbarcode1D) As Byte()
+        Dim file As String = Path.GetTempFileName()
+        barcode.saveToFile(file, "PNG")
+        Return IO.File.ReadAllBytes(file)
+    End Function
+
+    ''' <summary>
     ''' One character for each module of moduleWidth pixels, from the first dark pixel of row y to
     ''' the last: "1" dark, "0" light, "?" where the module is not all one or the other.
     ''' </summary>

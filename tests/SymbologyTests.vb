@@ -10,10 +10,7 @@ Public Class SymbologyTests
         Assert.Equal(Modules(Join({"nwnnwnwnn", "wnwnnwnnn", "wnnnwnnwn", "nnnnwwnnw", "wnnnwwnnn", "wnwwnnnnn", "nnwwnnwnn", "wwwnnnnnn", "nwnnwnwnn"}, "n")), PaintRow(barcode, 12))
         ' CODE39W without a check character paints the same bars and the same text
         Dim plain As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.BAR39, .Code = "CODE39W", .BarCheckCharacter = False}
-        Dim files As String() = {Path.GetTempFileName(), Path.GetTempFileName()}
-        barcode.saveToFile(files(0), "PNG")
-        plain.saveToFile(files(1), "PNG")
-        Assert.Equal(File.ReadAllBytes(files(1)), File.ReadAllBytes(files(0)))
+        Assert.Equal(SavedPng(plain), SavedPng(barcode))
     End Sub
 
     <Fact>
@@ -166,10 +163,7 @@ Public Class SymbologyTests
         Assert.Equal({mainRows(1), "1011" & Ean("1", "L") & "01" & Ean("2", "L")}, Regex.Split(PaintRow(upce, 30), "0{7,}"))
         ' A new BarSupplement prints its own digits, as on a control that never showed the old ones
         ean13.BarSupplement = "12345"
-        Dim files As String() = {Path.GetTempFileName(), Path.GetTempFileName()}
-        ean13.saveToFile(files(0), "PNG")
         Dim fresh As New Rbarcode1D() With {.BarType = Rbarcode1D.tbarType.EAN13, .Code = "400638133393", .BarHeight = 60, .BarUPCEANSupplement5 = "True", .BarSupplement = "12345"}
-        fresh.saveToFile(files(1), "PNG")
-        Assert.Equal(File.ReadAllBytes(files(1)), File.ReadAllBytes(files(0)))
+        Assert.Equal(SavedPng(fresh), SavedPng(ean13))
     End Sub
 End Class
