@@ -499,7 +499,7 @@ oops:
         ' The check digit tops the digit sum up to a multiple of 10. Example: 12345 sums to 15, so
         ' the check digit is 5.
         For i = Len(wText) - 1 To 0 Step -1
-            temp = "" & subStr(wText, i, 1)
+            temp = subStr(wText, i, 1)
             sum = sum + findPair(encPostNet, nPostNet, temp)
         Next i
         check = sum Mod 10
@@ -511,7 +511,7 @@ oops:
         End If
 
         For i = 0 To Len(txt) - 1
-            temp = "" & subStr(txt, i, 1)
+            temp = subStr(txt, i, 1)
             j = findPair(encPostNet, nPostNet, temp)
             paintPostNetBars(g, encPostNet(j * 2 + 1), ypos)
         Next i
@@ -549,7 +549,7 @@ oops:
         Dim sumEven As Integer = 0
         odd = True
         For i = Len(txt) - 1 To 0 Step -1
-            c1 = "" & subStr(txt, i, 1)
+            c1 = subStr(txt, i, 1)
             If odd Then
                 sumOdd = sumOdd + findPair(enc25, count25, c1)
             Else
@@ -570,13 +570,13 @@ oops:
 
         ' Pairs of digits: bars from the first, spaces from the second
         For i = 0 To Len(txt) - 1 Step 2
-            c1 = "" & subStr(txt, i, 1)
-            c2 = "" & subStr(txt, i + 1, 1)
+            c1 = subStr(txt, i, 1)
+            c2 = subStr(txt, i + 1, 1)
             j1 = findPair(enc25, count25, c1)
             j2 = findPair(enc25, count25, c2)
             For k = 0 To 4
-                paintBars(g, "b", "" & subStr(enc25(j1 * 2 + 1), k, 1))
-                paintBars(g, "w", "" & subStr(enc25(j2 * 2 + 1), k, 1))
+                paintBars(g, "b", subStr(enc25(j1 * 2 + 1), k, 1))
+                paintBars(g, "w", subStr(enc25(j2 * 2 + 1), k, 1))
             Next
         Next
 
@@ -602,7 +602,7 @@ oops:
         Dim sumEven As Integer = 0
         odd = True
         For i = Len(txt) - 1 To 0 Step -1
-            c = "" & subStr(txt, i, 1)
+            c = subStr(txt, i, 1)
             If odd Then
                 ' findPair returns the index as an Object. Asc of its text minus Asc("0") gives
                 ' the index back for 0 to 9, which equals the digit.
@@ -624,11 +624,11 @@ oops:
         ' Every element of a digit is a bar followed by a wide space. Characters outside enc25 are
         ' skipped.
         For i = 0 To Len(txt) - 1
-            c = "" & subStr(txt, i, 1)
+            c = subStr(txt, i, 1)
             j = findPair(enc25, count25, c)
             If j >= 0 Then
                 For k = 0 To Len(enc25(j * 2 + 1)) - 1
-                    paintBars(g, "b", "" & subStr(enc25(j * 2 + 1), k, 1))
+                    paintBars(g, "b", subStr(enc25(j * 2 + 1), k, 1))
                     paintBars(g, "w", "w")
                 Next
             End If
@@ -653,7 +653,7 @@ oops:
         ' These recorded edges let paintBarcode centre each half's digits between the guards.
         xstartEAN = xpos
         For i = 0 To Len(wText) - 1
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             j = -1
             ' The left six digits start with a space element, the right six with a bar.
             If i <= 5 Then
@@ -677,9 +677,9 @@ oops:
         ' Supplement digits come from BarSupplement when it is not empty; the text passed here is
         ' used only otherwise.
         If showSup2 Then
-            paintSup2(g, CStr(subStr(wText, 1, 2)))
+            paintSup2(g, subStr(wText, 1, 2))
         ElseIf showSup5 Then
-            paintSup5(g, CStr(subStr(wText, 1, 5)))
+            paintSup5(g, subStr(wText, 1, 5))
         End If
     End Sub
 
@@ -704,11 +704,11 @@ oops:
 
         ' The first digit selects the parity of the left half
         parity = ean13Parity(CInt(Val(subStr(wText, 0, 1))))
-        j = findPair(eanOdd, countEANOdd, "" + subStr(wText, 1, 1))
+        j = findPair(eanOdd, countEANOdd, subStr(wText, 1, 1))
         paintBars(g, "wbwb", eanOdd(j * 2 + 1))
 
         For i = 2 To 11
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             j = -1
             If i <= 6 Then
                 table = eanOdd
@@ -728,7 +728,7 @@ oops:
                 xstartUPC = xpos
             End If
         Next
-        j = findPair(eanRight, countEANRight, "" + subStr(wText, 12, 1))
+        j = findPair(eanRight, countEANRight, subStr(wText, 12, 1))
         paintBars(g, "bwbw", eanRight(j * 2 + 1))
 
         xEndUPC = xpos
@@ -736,9 +736,9 @@ oops:
         xEndCode = xpos
 
         If showSup2 Then
-            paintSup2(g, CStr(subStr(wText, 2, 2)))
+            paintSup2(g, subStr(wText, 2, 2))
         ElseIf showSup5 Then
-            paintSup5(g, CStr(subStr(wText, 2, 5)))
+            paintSup5(g, subStr(wText, 2, 5))
         End If
     End Sub
 
@@ -779,9 +779,9 @@ oops:
         Dim weight As Integer = 1
         Dim tableCount As Integer
         For i = 0 To Len(wText) - 1
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             If CodeSet = tCode128Type.code128C Then
-                pair = "" & c
+                pair = c
                 ' Advancing i inside the loop consumes the second digit of the pair, so weight
                 ' still rises once per pair.
                 i = i + 1
@@ -847,7 +847,7 @@ oops:
     ''' and set B is chosen.
     ''' </summary>
     Private Function selectCode128Set(ByVal e As String, ByVal init As Integer) As tCode128Type
-        If Len(e) >= init + 4 AndAlso (isDigitChar(CStr(subStr(e, init, 1))) And isDigitChar(CStr(subStr(e, init + 1, 1))) And isDigitChar(CStr(subStr(e, init + 2, 1))) And isDigitChar(CStr(subStr(e, init + 3, 1)))) Then
+        If Len(e) >= init + 4 AndAlso (isDigitChar(subStr(e, init, 1)) And isDigitChar(subStr(e, init + 1, 1)) And isDigitChar(subStr(e, init + 2, 1)) And isDigitChar(subStr(e, init + 3, 1))) Then
             Return tCode128Type.code128C
         ElseIf findControlChar(e, init) < findLowerCase(e, init) Then
             Return tCode128Type.code128A
@@ -941,7 +941,7 @@ oops:
             If currentSet = tCode128Type.code128C Then
                 table = Code128C
             End If
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             c = translateFNC(c)
 
             ' FNC1 after the start character
@@ -955,9 +955,9 @@ oops:
 
             If currentSet = tCode128Type.code128C Then
                 done = False
-                pair = "" & c
+                pair = c
                 ' Two consecutive digits go out as one set C value, and i skips the second.
-                If i < Len(wText) - 1 AndAlso (isDigitChar(pair) And isDigitChar(CStr(subStr(wText, i + 1, 1)))) Then
+                If i < Len(wText) - 1 AndAlso (isDigitChar(pair) And isDigitChar(subStr(wText, i + 1, 1))) Then
                     pair = pair & subStr(wText, i + 1, 1)
                     j = findIndex(Code128C, count128C, pair)
                     If j >= 0 Then
@@ -1093,7 +1093,7 @@ oops:
         paintGuardBars(g, "bwb", "nnn", 0)
         xstartEAN = xpos
         For i = 0 To 7
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             j = -1
             If i <= 3 Then
                 j = findPair(eanOdd, countEANOdd, c)
@@ -1114,9 +1114,9 @@ oops:
         xEndCode = xpos
 
         If showSup2 Then
-            paintSup2(g, CStr(subStr(wText, 2, 2)))
+            paintSup2(g, subStr(wText, 2, 2))
         ElseIf showSup5 Then
-            paintSup5(g, CStr(subStr(wText, 2, 5)))
+            paintSup5(g, subStr(wText, 2, 5))
         End If
     End Sub
 
@@ -1172,7 +1172,7 @@ oops:
         End If
 
         For i = 0 To Len(upceText) - 1
-            c = "" & subStr(upceText, i, 1)
+            c = subStr(upceText, i, 1)
             j = -1
             table = supOdd
             If subStr(parity, i, 1) = "E" Then
@@ -1187,9 +1187,9 @@ oops:
         xEndCode = xpos
 
         If showSup2 Then
-            paintSup2(g, CStr(subStr(upceText, 0, 2)))
+            paintSup2(g, subStr(upceText, 0, 2))
         ElseIf showSup5 Then
-            paintSup5(g, CStr(subStr(upceText, 0, 5)))
+            paintSup5(g, subStr(upceText, 0, 5))
         End If
     End Sub
 
@@ -1233,7 +1233,7 @@ oops:
         If subStr(parity, 0, 1) = "E" Then
             table = supEven
         End If
-        j = findPair(table, countSupEven, CStr(subStr(chars, 0, 1)))
+        j = findPair(table, countSupEven, subStr(chars, 0, 1))
         paintGuardBars(g, "wbwb", table(j * 2 + 1), supTop)
 
         paintGuardBars(g, "wb", "11", supTop)
@@ -1242,7 +1242,7 @@ oops:
         If subStr(parity, 1, 1) = "E" Then
             table = supEven
         End If
-        j = findPair(table, countSupEven, CStr(subStr(chars, 1, 1)))
+        j = findPair(table, countSupEven, subStr(chars, 1, 1))
         paintGuardBars(g, "wbwb", table(j * 2 + 1), supTop)
 
         xEndSup = xpos
@@ -1295,7 +1295,7 @@ oops:
             If subStr(parity, k, 1) = "E" Then
                 table = supEven
             End If
-            j = findPair(table, countSupEven, CStr(subStr(chars, k, 1)))
+            j = findPair(table, countSupEven, subStr(chars, k, 1))
             paintGuardBars(g, "wbwb", table(j * 2 + 1), supTop)
             If k < 4 Then
                 paintGuardBars(g, "wb", "11", supTop)
@@ -1361,7 +1361,7 @@ oops:
             paintBars(g, "bwbwbwbwb", enc39(j * 2 + 1))
             xpos += gap
             ' The check character is added to the printed text as well.
-            sText = wText & "" & enc39(j * 2)
+            sText = wText & enc39(j * 2)
         End If
 
         ' Stop character
@@ -1383,7 +1383,7 @@ oops:
         Dim weight As Integer = 1
         sum = 0
         For i = Len(wText) - 1 To 0 Step -1
-            sum = sum + findPair(enc11, count11, "" + subStr(wText, i, 1)) * weight
+            sum = sum + findPair(enc11, count11, subStr(wText, i, 1)) * weight
             weight += 1
             If weight = 11 Then
                 weight = 1
@@ -1394,7 +1394,7 @@ oops:
         weight = 2
         sum = checkC
         For i = Len(wText) - 1 To 0 Step -1
-            sum = sum + findPair(enc11, count11, "" + subStr(wText, i, 1)) * weight
+            sum = sum + findPair(enc11, count11, subStr(wText, i, 1)) * weight
             weight += 1
             If weight = 10 Then
                 weight = 1
@@ -1431,14 +1431,14 @@ oops:
         Dim sum As Integer = 0
 
         ' Start character
-        paintBars(g, "bwbwbwbw", encCodabar(findPair(encCodabar, countCodabar, "" & cstartChar) * 2 + 1) & "n")
+        paintBars(g, "bwbwbwbw", encCodabar(findPair(encCodabar, countCodabar, cstartChar) * 2 + 1) & "n")
 
         ' Start and stop characters count in the sum, and the check tops it up to a multiple of
         ' 16. Example: start A (16), stop B (17) and "1234" give 43, so the check value is 5.
         ' cstartChar and cstopChar must be keys of encCodabar.
-        sum = findPair(encCodabar, countCodabar, "" & cstartChar) + findPair(encCodabar, countCodabar, "" & cstopChar)
+        sum = findPair(encCodabar, countCodabar, cstartChar) + findPair(encCodabar, countCodabar, cstopChar)
         For i = Len(wText) - 1 To 0 Step -1
-            sum = sum + findPair(encCodabar, countCodabar, "" + subStr(wText, i, 1))
+            sum = sum + findPair(encCodabar, countCodabar, subStr(wText, i, 1))
         Next
         check = sum Mod 16
         If check <> 0 Then
@@ -1459,7 +1459,7 @@ oops:
         End If
 
         ' Stop character
-        paintBars(g, "bwbwbwb", encCodabar(findPair(encCodabar, countCodabar, "" & cstopChar) * 2 + 1))
+        paintBars(g, "bwbwbwb", encCodabar(findPair(encCodabar, countCodabar, cstopChar) * 2 + 1))
     End Sub
 
     Private Sub paintCodeMSI(ByVal g As Graphics)
@@ -1482,16 +1482,16 @@ oops:
         For i = Len(wText) - 1 To 0 Step -1
             If Not odd Then
                 ' As in paintIndustrial, Asc of the index text minus Asc("0") yields the digit.
-                sum = sum + Asc(findPair(encMSI, countMSI, "" + subStr(wText, i, 1))) - Asc("0")
+                sum = sum + Asc(findPair(encMSI, countMSI, subStr(wText, i, 1))) - Asc("0")
             End If
             If odd Then
-                oddDigits = findPair(encMSI, countMSI, "" + subStr(wText, i, 1)) & oddDigits
+                oddDigits = findPair(encMSI, countMSI, subStr(wText, i, 1)) & oddDigits
             End If
             odd = Not odd
         Next
         oddDigits = "" & (Val(oddDigits) * 2)
         For i = Len(oddDigits) - 1 To 0 Step -1
-            sum = sum + Asc(findPair(encMSI, countMSI, "" + subStr(oddDigits, i, 1))) - Asc("0")
+            sum = sum + Asc(findPair(encMSI, countMSI, subStr(oddDigits, i, 1))) - Asc("0")
         Next
         check = sum Mod 10
         If check <> 0 Then
@@ -1553,7 +1553,7 @@ oops:
             j = sum Mod 43
             paintBars(g, "bwbwbwbwb", enc39(j * 2 + 1))
             xpos += gap
-            sText = wText & "" & enc39(j * 2)
+            sText = wText & enc39(j * 2)
         End If
 
         ' Stop character
@@ -1571,7 +1571,7 @@ oops:
 
         Dim weight As Integer
         For i = 0 To Len(wText)
-            c = "" & subStr(wText, i, 1)
+            c = subStr(wText, i, 1)
             j = findPair(enc93, count93, c)
             If j > -1 Then
                 sum = sum + j
@@ -1585,7 +1585,7 @@ oops:
         weight = 1
         sum = 0
         For i = Len(wText) - 1 To 0 Step -1
-            sum = sum + findPair(enc93, count93, "" & subStr(wText, i, 1)) * weight
+            sum = sum + findPair(enc93, count93, subStr(wText, i, 1)) * weight
             weight += 1
             If weight = 21 Then
                 weight = 1
@@ -1596,7 +1596,7 @@ oops:
         weight = 2
         sum = checkC
         For i = Len(wText) - 1 To 0 Step -1
-            sum = sum + findPair(enc93, count93, "" & subStr(wText, i, 1)) * weight
+            sum = sum + findPair(enc93, count93, subStr(wText, i, 1)) * weight
             weight += 1
             If weight = 16 Then
                 weight = 1
@@ -1763,9 +1763,8 @@ oops:
     ''' Zero-based wrapper over Mid. A start past the end gives an empty string, so callers can read
     ''' beyond the text without an exception. start must not be negative.
     ''' </summary>
-    Private Function subStr(ByVal e As String, ByVal start As Integer, ByVal length As Integer) As Object
-        Dim r As Object = Mid(e, start + 1, length)
-        Return r
+    Private Function subStr(ByVal e As String, ByVal start As Integer, ByVal length As Integer) As String
+        Return Mid(e, start + 1, length)
     End Function
 
     ''' <summary>
@@ -2084,13 +2083,13 @@ oops:
             If BarType = tbarType.EAN13 And guardBars And Len(sText) >= 13 Then
                 ' EAN-13 prints the first digit left of the start guard. The other twelve are
                 ' centred in two groups of six between the recorded guard positions.
-                g.DrawString(CStr(subStr(sText, 0, 1)), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(CStr(subStr(sText, 1, 6)), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 1, 6), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(sText, 1, 6)), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(CStr(subStr(sText, 7, 6)), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 1, 6), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 7, 6), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(sText, 7, 6)), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(sText, 7, 6), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2099,24 +2098,24 @@ oops:
             If BarType = tbarType.UPCA And guardBars And Len(sText) >= 12 Then
                 ' UPC-A prints the first digit left of the start guard and the twelfth right of
                 ' the end guard. Digits two to eleven are centred under the two halves.
-                g.DrawString(CStr(subStr(sText, 0, 1)), mfont, textBrush, New PointF(leftMargin - charWidthVal, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(CStr(subStr(sText, 1, 5)), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 1, 5), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(sText, 1, 5)), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(CStr(subStr(sText, 6, 5)), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 1, 5), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 6, 5), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(sText, 6, 5)), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
-                g.DrawString(CStr(subStr(sText, 11, 2)), mfont, textBrush, New PointF(xEndCode + 3, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(sText, 6, 5), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(sText, 11, 2), mfont, textBrush, New PointF(xEndCode + 3, barHeightPixels + 4 + topMargin))
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
             If BarType = tbarType.EAN8 And guardBars And Len(sText) >= 8 Then
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(CStr(subStr(sText, 0, 4)), mfont).Width) / 2)
+                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 0, 4), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(wText, 0, 4)), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(CStr(subStr(sText, 4, 4)), mfont).Width) / 2)
+                g.DrawString(subStr(wText, 0, 4), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 4, 4), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(CStr(subStr(wText, 4, 4)), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(wText, 4, 4), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2126,7 +2125,7 @@ oops:
             If BarType = tbarType.UPCE And guardBars Then
                 ' UPC-E prints the number-system digit of the 12-digit Code value on the left and
                 ' the six suppressed digits between the guards.
-                g.DrawString(CStr(subStr(wText, 0, 1)), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(wText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
 
                 supSep = CInt((xEndUPC - xstartEAN - g.MeasureString(sText, mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
