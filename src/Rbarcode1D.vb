@@ -398,7 +398,7 @@ Public Class Rbarcode1D
     ''' Draws w one-pixel columns starting at xpos and always advances xpos by w. A space is
     ''' therefore just skipped pixels over the background cleared in paintBarcode.
     ''' </summary>
-    Private Sub paintBlack(ByVal g As Graphics, ByVal w As Integer, ByVal paint As Boolean, ByVal height As Integer)
+    Private Sub paintBlack(ByVal g As Graphics, ByVal w As Integer, ByVal paint As Boolean, ByVal top As Integer)
         Dim myPen As Pen
         Dim startPt, endpt As PointF
         Dim i As Integer
@@ -406,10 +406,10 @@ Public Class Rbarcode1D
         If paint Then
             myPen = New Pen(mbarColor, 1)
             For i = 0 To w - 1
-                startPt = New PointF(xpos + i, height)
+                startPt = New PointF(xpos + i, top)
                 ' cHeightAdd is non-zero only while paintGuardBars runs, which lengthens guard
                 ' bars downward.
-                endpt = New PointF(xpos + i, height + barHeightPixels - 1 + cHeightAdd)
+                endpt = New PointF(xpos + i, top + barHeightPixels - 1 + cHeightAdd)
                 g.DrawLine(myPen, startPt, endpt)
             Next
             myPen.Dispose()
@@ -462,7 +462,7 @@ oops:
     ''' "0" is a short bar aligned to the bottom of the tall bars, and "1" is a tall bar. Each
     ''' element advances narrowBar + wideBar, the bar plus its gap.
     ''' </summary>
-    Private Sub paintPostNetBars(ByVal g As Graphics, ByVal e As String, ByVal height As Integer)
+    Private Sub paintPostNetBars(ByVal g As Graphics, ByVal e As String, ByVal top As Integer)
         Dim i As Integer
         Dim c As String
         Dim shortBar As Integer = shortBarHeight
@@ -471,10 +471,10 @@ oops:
         For i = 1 To Len(e)
             c = subStr(e, i - 1, 1)
             If c = "0" Then
-                g.FillRectangle(barBrush, xpos, height + (tallBar - shortBar), narrowBar, shortBar)
+                g.FillRectangle(barBrush, xpos, top + (tallBar - shortBar), narrowBar, shortBar)
             End If
             If c = "1" Then
-                g.FillRectangle(barBrush, xpos, height, narrowBar, tallBar)
+                g.FillRectangle(barBrush, xpos, top, narrowBar, tallBar)
             End If
 
             xpos += narrowBar
@@ -1739,22 +1739,22 @@ oops:
     ''' other colour leaves a gap of the same width. A width character outside this set neither
     ''' draws nor moves xpos.
     ''' </summary>
-    Private Sub paintBars(ByVal g As Graphics, ByVal colors As String, ByVal widths As String, ByVal height As Integer)
+    Private Sub paintBars(ByVal g As Graphics, ByVal colors As String, ByVal widths As String, ByVal top As Integer)
         Dim J As Integer
         Dim c As String
-        Dim middle As String
+        Dim widthChar As String
         For J = 0 To Len(colors) - 1
 
             c = subStr(colors, J, 1)
 
-            middle = subStr(widths, J, 1)
+            widthChar = subStr(widths, J, 1)
 
-            If middle = "n" Then paintBlack(g, narrowBar, c = "b", height)
-            If middle = "w" Then paintBlack(g, wideBar, c = "b", height)
-            If middle = "1" Then paintBlack(g, narrowBar, c = "b", height)
-            If middle = "2" Then paintBlack(g, narrowBar * 2, c = "b", height)
-            If middle = "3" Then paintBlack(g, narrowBar * 3, c = "b", height)
-            If middle = "4" Then paintBlack(g, narrowBar * 4, c = "b", height)
+            If widthChar = "n" Then paintBlack(g, narrowBar, c = "b", top)
+            If widthChar = "w" Then paintBlack(g, wideBar, c = "b", top)
+            If widthChar = "1" Then paintBlack(g, narrowBar, c = "b", top)
+            If widthChar = "2" Then paintBlack(g, narrowBar * 2, c = "b", top)
+            If widthChar = "3" Then paintBlack(g, narrowBar * 3, c = "b", top)
+            If widthChar = "4" Then paintBlack(g, narrowBar * 4, c = "b", top)
 
         Next
     End Sub
