@@ -819,7 +819,7 @@ oops:
 
         If checksumAdd Then
             ' The check value indexes code128Bars directly and is always within 0 to 102.
-            check = sum Mod 103
+            check = sum Mod count128Bars
             paintBars(g, "bwbwbw", code128Bars(check))
         End If
 
@@ -1068,7 +1068,7 @@ oops:
         Next
 
         If checksumAdd Then
-            check = sum Mod 103
+            check = sum Mod count128Bars
             paintBars(g, "bwbwbw", code128Bars(check))
         End If
 
@@ -1535,7 +1535,7 @@ oops:
             ' Character codes index ext39, whose entries are one or two base Code 39 characters.
             ' Each base character is drawn and counted in the check sum separately. Codes from
             ' 128 up are skipped.
-            If code < 128 Then
+            If code < countExt39 Then
                 ext = ext39(code)
                 For k = 0 To Len(ext) - 1
                     c = subStr(ext, k, 1)
@@ -1591,7 +1591,7 @@ oops:
                 weight = 1
             End If
         Next
-        checkC = sum Mod 47
+        checkC = sum Mod count93
 
         weight = 2
         sum = checkC
@@ -1602,7 +1602,7 @@ oops:
                 weight = 1
             End If
         Next
-        checkK = sum Mod 47
+        checkK = sum Mod count93
 
         ' Check characters
         If checksumAdd Then
@@ -1630,7 +1630,7 @@ oops:
         Dim weight As Integer
         For i = 0 To Len(wText) - 1
             code = Asc(subStr(wText, i, 1))
-            If code < 128 Then
+            If code < countExt93 Then
                 ext = ext93(code)
                 ' Three-character entries are a two-character shift key followed by a base
                 ' character, and both are drawn.
@@ -1652,7 +1652,7 @@ oops:
         sum = 0
         For i = Len(wText) - 1 To 0 Step -1
             code = Asc(subStr(wText, i, 1))
-            If code < 128 Then
+            If code < countExt93 Then
                 ext = ext93(code)
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
@@ -1682,13 +1682,13 @@ oops:
                 End If
             End If
         Next
-        checkC = sum Mod 47
+        checkC = sum Mod count93
 
         weight = 2
         sum = checkC
         For i = Len(wText) - 1 To 0 Step -1
             code = Asc(subStr(wText, i, 1))
-            If code < 128 Then
+            If code < countExt93 Then
                 ext = ext93(code)
                 If Len(ext) = 3 Then
                     c = subStr(ext, 0, 1) + subStr(ext, 1, 1)
@@ -1716,7 +1716,7 @@ oops:
                 End If
             End If
         Next
-        checkK = sum Mod 47
+        checkK = sum Mod count93
 
         ' Check characters
         If checksumAdd Then
@@ -1902,7 +1902,7 @@ oops:
             End If
             For i = 0 To Len(wText) - 1
                 j = Asc(subStr(wText, i, 1))
-                If j < 128 Then
+                If j < countExt39 Then
                     temp = ext39(j)
                     n = n + Len(temp)
                 End If
@@ -1920,7 +1920,7 @@ oops:
             last = Len(wText) - 1
             For i = 0 To last
                 j = Asc(subStr(wText, i, 1))
-                If j < 128 Then
+                If j < countExt39 Then
                     ' CODE93 and CODE93EXT count characters through the ext39 table; two-character
                     ' entries count as two symbols.
                     temp = ext39(j)
