@@ -465,16 +465,14 @@ oops:
     Private Sub paintPostNetBars(ByVal g As Graphics, ByVal e As String, ByVal top As Integer)
         Dim i As Integer
         Dim c As String
-        Dim shortBar As Integer = shortBarHeight
-        Dim tallBar As Integer = tallBarHeight
         Dim barBrush As New SolidBrush(mbarColor)
         For i = 1 To Len(e)
             c = subStr(e, i - 1, 1)
             If c = "0" Then
-                g.FillRectangle(barBrush, xpos, top + (tallBar - shortBar), narrowBar, shortBar)
+                g.FillRectangle(barBrush, xpos, top + (tallBarHeight - shortBarHeight), narrowBar, shortBarHeight)
             End If
             If c = "1" Then
-                g.FillRectangle(barBrush, xpos, top, narrowBar, tallBar)
+                g.FillRectangle(barBrush, xpos, top, narrowBar, tallBarHeight)
             End If
 
             xpos += narrowBar
@@ -885,11 +883,7 @@ oops:
     End Function
 
     Private Function isDigitChar(ByVal e As String) As Boolean
-        Dim result As Boolean = False
-        If e >= "0" And e <= "9" Then
-            result = True
-        End If
-        Return result
+        Return e >= "0" And e <= "9"
     End Function
 
     Private Sub paintCodeEAN128(ByVal g As Graphics)
@@ -1306,15 +1300,14 @@ oops:
     End Sub
 
     Private Sub paintMatrix(ByVal g As Graphics)
-        Dim c, txt As String
+        Dim c As String
         Dim i As Integer
         Dim j As Integer = 0
-        txt = wText
 
         ' Start character
         paintBars(g, "bwbwbw", "wnnnnn")
 
-        For i = 0 To Len(txt) - 1
+        For i = 0 To Len(wText) - 1
             c = subStr(wText, i, 1)
             j = findPair(enc25, count25, c)
             If j >= 0 Then
@@ -1892,8 +1885,7 @@ oops:
             codeLength = (n + 2) * ((3 * wideFactor) + 6) * moduleWidth + ((n + 1) * intraspace * moduleWidth)
         End If
 
-        Dim temp As String
-        Dim i, last As Integer
+        Dim i As Integer
         If BarType = tbarType.BAR39EXT Then
             n = 0
 
@@ -1903,8 +1895,7 @@ oops:
             For i = 0 To Len(wText) - 1
                 j = Asc(subStr(wText, i, 1))
                 If j < countExt39 Then
-                    temp = ext39(j)
-                    n = n + Len(temp)
+                    n = n + Len(ext39(j))
                 End If
             Next i
 
@@ -1917,14 +1908,12 @@ oops:
             If checksumAdd Then
                 n = n + 1
             End If
-            last = Len(wText) - 1
-            For i = 0 To last
+            For i = 0 To Len(wText) - 1
                 j = Asc(subStr(wText, i, 1))
                 If j < countExt39 Then
                     ' CODE93 and CODE93EXT count characters through the ext39 table; two-character
                     ' entries count as two symbols.
-                    temp = ext39(j)
-                    If Len(temp) = 1 Then
+                    If Len(ext39(j)) = 1 Then
                         n = n + 1
                     Else
                         n = n + 2
@@ -2035,7 +2024,6 @@ oops:
         Dim demoFont As Font
         Dim charWidthVal As Long
         Dim supSep As Integer
-        Dim sizeText As String
         Dim charHeightVal As Long
         Dim xText As Integer
 
@@ -2053,8 +2041,7 @@ oops:
             ' A failed width measurement leaves charWidthVal at 0, which falls back to the
             ' character height below.
             On Error Resume Next
-            sizeText = "X"
-            charWidthVal = CLng(g.MeasureString(sizeText, mfont).Width)
+            charWidthVal = CLng(g.MeasureString("X", mfont).Width)
             On Error GoTo 0
 
             If charWidthVal = 0 Then
