@@ -369,7 +369,7 @@ Public Class Rbarcode1D
         shortBarHeight = 10
 
         guardBars = True
-        cUPCESystem = CStr(1)
+        cUPCESystem = "1"
         cstartChar = "A"
         cstopChar = "B"
 
