@@ -1,6 +1,6 @@
 ''' <summary>
-''' One test for each symbology of ../shared/JOBS.md: the modules along a row near the top of the
-''' bars, above the trial mark, against the standard's patterns for that input.
+''' One test for each symbology: the modules along a row near the top of the bars, above the trial
+''' mark, against the standard's patterns for that input.
 ''' </summary>
 Public Class SymbologyTests
     <Fact>
