@@ -59,10 +59,10 @@ Public Class Rbarcode1D
     Private shortBarHeight As Integer
 
     'Positions of the guard bars and supplement
-    Private xstartEAN As Integer
-    Private xendEAN As Integer
-    Private xstartUPC As Integer
-    Private xEndUPC As Integer
+    Private xstartLeft As Integer
+    Private xendLeft As Integer
+    Private xstartRight As Integer
+    Private xEndRight As Integer
     Private xEndCode As Integer
     Private xstartSup As Integer
     Private xEndSup As Integer
@@ -649,7 +649,7 @@ oops:
 
         paintGuardBars(g, "bwb", "nnn", 0)
         ' These recorded edges let paintBarcode centre each half's digits between the guards.
-        xstartEAN = xpos
+        xstartLeft = xpos
         For i = 0 To Len(wText) - 1
             c = subStr(wText, i, 1)
             j = -1
@@ -663,12 +663,12 @@ oops:
             End If
 
             If i = 5 Then
-                xendEAN = xpos
+                xendLeft = xpos
                 paintGuardBars(g, "wbwbw", "nnnnn", 0)
-                xstartUPC = xpos
+                xstartRight = xpos
             End If
         Next
-        xEndUPC = xpos
+        xEndRight = xpos
         paintGuardBars(g, "bwb", "nnn", 0)
         xEndCode = xpos
 
@@ -698,7 +698,7 @@ oops:
         End If
 
         paintGuardBars(g, "bwb", "nnn", 0)
-        xstartEAN = xpos
+        xstartLeft = xpos
 
         ' The first digit selects the parity of the left half
         parity = ean13Parity(CInt(Val(subStr(wText, 0, 1))))
@@ -721,15 +721,15 @@ oops:
             End If
 
             If i = 6 Then
-                xendEAN = xpos
+                xendLeft = xpos
                 paintGuardBars(g, "wbwbw", "nnnnn", 0)
-                xstartUPC = xpos
+                xstartRight = xpos
             End If
         Next
         j = findPair(eanRight, countEANRight, subStr(wText, 12, 1))
         paintBars(g, "bwbw", eanRight(j * 2 + 1))
 
-        xEndUPC = xpos
+        xEndRight = xpos
         paintGuardBars(g, "bwb", "nnn", 0)
         xEndCode = xpos
 
@@ -1085,7 +1085,7 @@ oops:
         End If
 
         paintGuardBars(g, "bwb", "nnn", 0)
-        xstartEAN = xpos
+        xstartLeft = xpos
         For i = 0 To 7
             c = subStr(wText, i, 1)
             j = -1
@@ -1098,12 +1098,12 @@ oops:
             End If
 
             If i = 3 Then
-                xendEAN = xpos
+                xendLeft = xpos
                 paintGuardBars(g, "wbwbw", "nnnnn", 0)
-                xstartUPC = xpos
+                xstartRight = xpos
             End If
         Next
-        xEndUPC = xpos
+        xEndRight = xpos
         paintGuardBars(g, "bwb", "nnn", 0)
         xEndCode = xpos
 
@@ -1156,7 +1156,7 @@ oops:
         sText = upceText
 
         paintGuardBars(g, "bwb", "nnn", 0)
-        xstartEAN = xpos
+        xstartLeft = xpos
 
         Dim parity As String = upceParity0(check)
         ' cUPCESystem holds the text "0" or "1"; the comparison converts it, and "1" selects
@@ -1175,7 +1175,7 @@ oops:
             j = findPair(table, countSupEven, c)
             paintBars(g, "wbwb", table(j * 2 + 1))
         Next
-        xEndUPC = xpos
+        xEndRight = xpos
         ' The UPC-E end guard has six elements, and no centre guard is drawn.
         paintGuardBars(g, "wbwbwb", "nnnnnn", 0)
         xEndCode = xpos
@@ -2071,12 +2071,12 @@ oops:
                 ' EAN-13 prints the first digit left of the start guard. The other twelve are
                 ' centred in two groups of six between the recorded guard positions.
                 g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 1, 6), mfont).Width) / 2)
+                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 6), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 1, 6), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 7, 6), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 1, 6), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 7, 6), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 7, 6), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(sText, 7, 6), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2086,23 +2086,23 @@ oops:
                 ' UPC-A prints the first digit left of the start guard and the twelfth right of
                 ' the end guard. Digits two to eleven are centred under the two halves.
                 g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 1, 5), mfont).Width) / 2)
+                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 5), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 1, 5), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 6, 5), mfont).Width) / 2)
+                g.DrawString(subStr(sText, 1, 5), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 6, 5), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 6, 5), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(sText, 6, 5), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
                 g.DrawString(subStr(sText, 11, 2), mfont, textBrush, New PointF(xEndCode + 3, barHeightPixels + 4 + topMargin))
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
             If BarType = tbarType.EAN8 And guardBars And Len(sText) >= 8 Then
-                supSep = CInt((xendEAN - xstartEAN - g.MeasureString(subStr(sText, 0, 4), mfont).Width) / 2)
+                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 0, 4), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(wText, 0, 4), mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndUPC - xstartUPC - g.MeasureString(subStr(sText, 4, 4), mfont).Width) / 2)
+                g.DrawString(subStr(wText, 0, 4), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
+                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 4, 4), mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(wText, 4, 4), mfont, textBrush, New PointF(xstartUPC + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(subStr(wText, 4, 4), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2114,9 +2114,9 @@ oops:
                 ' the six suppressed digits between the guards.
                 g.DrawString(subStr(wText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
 
-                supSep = CInt((xEndUPC - xstartEAN - g.MeasureString(sText, mfont).Width) / 2)
+                supSep = CInt((xEndRight - xstartLeft - g.MeasureString(sText, mfont).Width) / 2)
                 If supSep < 0 Then supSep = 0
-                g.DrawString(sText, mfont, textBrush, New PointF(xstartEAN + supSep, barHeightPixels + 4 + topMargin))
+                g.DrawString(sText, mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
