@@ -2023,7 +2023,7 @@ oops:
 
         Dim demoFont As Font
         Dim charWidthVal As Long
-        Dim supSep As Integer
+        Dim textOffset As Integer
         Dim charHeightVal As Long
         Dim xText As Integer
 
@@ -2052,9 +2052,9 @@ oops:
                 If BarType = tbarType.EAN8 Or BarType = tbarType.UPCA Or BarType = tbarType.UPCE Or BarType = tbarType.EAN13 Then
                     ' Centring offset, clamped at 0. Example: a 40-pixel supplement and 24 pixels
                     ' of text give 8 pixels.
-                    supSep = CInt((xEndSup - xstartSup - Len(suppText) * charWidthVal) / 2)
-                    If supSep < 0 Then supSep = 0
-                    g.DrawString(suppText, mfont, textBrush, New PointF(xstartSup + supSep, topMargin + supTop - 2))
+                    textOffset = CInt((xEndSup - xstartSup - Len(suppText) * charWidthVal) / 2)
+                    If textOffset < 0 Then textOffset = 0
+                    g.DrawString(suppText, mfont, textBrush, New PointF(xstartSup + textOffset, topMargin + supTop - 2))
                 End If
             End If
             If BarType = tbarType.POSTNET Then
@@ -2071,12 +2071,12 @@ oops:
                 ' EAN-13 prints the first digit left of the start guard. The other twelve are
                 ' centred in two groups of six between the recorded guard positions.
                 g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 6), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 1, 6), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 7, 6), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 7, 6), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 6), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(sText, 1, 6), mfont, textBrush, New PointF(xstartLeft + textOffset, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 7, 6), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(sText, 7, 6), mfont, textBrush, New PointF(xstartRight + textOffset, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2086,23 +2086,23 @@ oops:
                 ' UPC-A prints the first digit left of the start guard and the twelfth right of
                 ' the end guard. Digits two to eleven are centred under the two halves.
                 g.DrawString(subStr(sText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 5), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 1, 5), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 6, 5), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(sText, 6, 5), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 1, 5), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(sText, 1, 5), mfont, textBrush, New PointF(xstartLeft + textOffset, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 6, 5), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(sText, 6, 5), mfont, textBrush, New PointF(xstartRight + textOffset, barHeightPixels + 4 + topMargin))
                 g.DrawString(subStr(sText, 11, 2), mfont, textBrush, New PointF(xEndCode + 3, barHeightPixels + 4 + topMargin))
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
             If BarType = tbarType.EAN8 And guardBars And Len(sText) >= 8 Then
-                supSep = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 0, 4), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(wText, 0, 4), mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
-                supSep = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 4, 4), mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(subStr(wText, 4, 4), mfont, textBrush, New PointF(xstartRight + supSep, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xendLeft - xstartLeft - g.MeasureString(subStr(sText, 0, 4), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(wText, 0, 4), mfont, textBrush, New PointF(xstartLeft + textOffset, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xEndRight - xstartRight - g.MeasureString(subStr(sText, 4, 4), mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(subStr(wText, 4, 4), mfont, textBrush, New PointF(xstartRight + textOffset, barHeightPixels + 4 + topMargin))
 
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
@@ -2114,9 +2114,9 @@ oops:
                 ' the six suppressed digits between the guards.
                 g.DrawString(subStr(wText, 0, 1), mfont, textBrush, New PointF(leftMargin - charWidthVal - 2, barHeightPixels + 4 + topMargin))
 
-                supSep = CInt((xEndRight - xstartLeft - g.MeasureString(sText, mfont).Width) / 2)
-                If supSep < 0 Then supSep = 0
-                g.DrawString(sText, mfont, textBrush, New PointF(xstartLeft + supSep, barHeightPixels + 4 + topMargin))
+                textOffset = CInt((xEndRight - xstartLeft - g.MeasureString(sText, mfont).Width) / 2)
+                If textOffset < 0 Then textOffset = 0
+                g.DrawString(sText, mfont, textBrush, New PointF(xstartLeft + textOffset, barHeightPixels + 4 + topMargin))
                 ypos = CInt(barHeightPixels + charHeightVal + 1 + topMargin)
                 Exit Sub
             End If
