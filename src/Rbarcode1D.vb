@@ -430,28 +430,28 @@ Public Class Rbarcode1D
     ''' on that path, and Err.Number on failure.
     ''' </summary>
     Public Function saveToFile(ByVal filename As String, ByVal fformat As String) As Integer
-        Dim grafico As Graphics
+        Dim bmpGraphics As Graphics
         Dim bmp As Bitmap
         bmp = New Bitmap(Me.Size.Width, Me.Size.Height)
 
-        grafico = Graphics.FromImage(bmp)
+        bmpGraphics = Graphics.FromImage(bmp)
         On Error GoTo oops
         firstPaint = False
         ' paintRefresh makes paintBarcode draw the demo label in every saved image.
         paintRefresh = True
 
-        Me.paintBarcode(grafico)
+        Me.paintBarcode(bmpGraphics)
         If fformat = "JPEG" Then bmp.Save(filename, ImageFormat.Jpeg)
         If fformat = "GIF" Then bmp.Save(filename, ImageFormat.Gif)
         If fformat = "PNG" Then bmp.Save(filename, ImageFormat.Png)
         paintRefresh = False
-        grafico.Dispose()
+        bmpGraphics.Dispose()
         bmp.Dispose()
 OOPSend:
         Exit Function
 oops:
         saveToFile = Err.Number
-        grafico.Dispose()
+        bmpGraphics.Dispose()
         bmp.Dispose()
 
         Resume OOPSend
